@@ -55,14 +55,11 @@ Module FileHelper
     End Function
 
     ''' <summary>
-    ''' bExs receives whether the file exists. False, with the error, only when the check fails.
+    ''' bExs receives whether the file exists. File.Exists does not throw, so the check never fails:
+    ''' it returns True and leaves the error as it is.
     ''' </summary>
     Public Function b_Dir1(ByVal qFil As String, ByRef bExs As Boolean, ByRef nRetErr As Integer, ByRef qRetErr As String) As Boolean
-        Try
-            bExs = IO.File.Exists(qFil)
-        Catch ex As Exception
-            Return b_ErrGet(nRetErr, qRetErr)
-        End Try
+        bExs = IO.File.Exists(qFil)
         Return True
     End Function
 

@@ -10,21 +10,21 @@ Public Class SetupTests
     Private ReadOnly qSrc As String = "src" & Guid.NewGuid().ToString("N")
     Private ReadOnly qTmp As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly qLst As String = FileHelper.q_AppPth(True) & Program.SetupListFile
+    Private ReadOnly qSrcPth As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, qSrc)
 
     Public Sub New()
         ' The source folder beside the program: a file, a listed sub-folder and an unlisted one.
-        Dim q As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, qSrc)
-        IO.Directory.CreateDirectory(IO.Path.Combine(q, "data"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(q, "docs"))
-        IO.File.WriteAllText(IO.Path.Combine(q, "App.exe"), "new")
-        IO.File.WriteAllText(IO.Path.Combine(q, "data", "d.txt"), "d")
-        IO.File.WriteAllText(IO.Path.Combine(q, "docs", "x.txt"), "x")
-        IO.Directory.CreateDirectory(IO.Path.Combine(qTmp, "desktop"))
-        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", IO.Path.Combine(qTmp, "desktop"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(qSrcPth, "data"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(qSrcPth, "docs"))
+        IO.File.WriteAllText(IO.Path.Combine(qSrcPth, "App.exe"), "new")
+        IO.File.WriteAllText(IO.Path.Combine(qSrcPth, "data", "d.txt"), "d")
+        IO.File.WriteAllText(IO.Path.Combine(qSrcPth, "docs", "x.txt"), "x")
+        IO.Directory.CreateDirectory(Folder("desktop"))
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Folder("desktop"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        IO.Directory.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, qSrc), True)
+        IO.Directory.Delete(qSrcPth, True)
         IO.Directory.Delete(qTmp, True)
         IO.File.Delete(qLst)
         For Each q As String In {qApp, qApp & "アンインストール"}
@@ -37,10 +37,14 @@ Public Class SetupTests
         Return IO.Path.Combine(qTmp, q)
     End Function
 
-    ' Writes setup.lst in Shift_JIS, with "data" as the first sub-folder, and loads it.
-    Private Sub Load(qKnd As String, qFol As String)
-        Dim q() As String = {qKnd, qId, qApp, qSrc, qFol, "App.exe", "data", "-", "-", "-", "-", "-", "-", "-", "-"}
+    ' Writes setup.lst in Shift_JIS, each value as "# value #".
+    Private Sub WriteLst(q() As String)
         IO.File.WriteAllLines(qLst, q.Select(Function(x) "# " & x & " #"), Text.Encoding.GetEncoding("shift_jis"))
+    End Sub
+
+    ' Writes setup.lst with "data" as the first sub-folder, and loads it.
+    Private Sub Load(qKnd As String, qFol As String)
+        WriteLst({qKnd, qId, qApp, qSrc, qFol, "App.exe", "data", "-", "-", "-", "-", "-", "-", "-", "-"})
         Assert.True(SetupFileStore.LoadSetupInfo(0, ""))
     End Sub
 
@@ -69,7 +73,7 @@ Public Class SetupTests
     <Fact>
     Public Sub StartReadsTheFifteenValuesOfSetupLst()
         Dim q() As String = {"i", "app.id", "アプリ名", "src", "C:\アプリ", "App.exe", "s1", "s2", "s3", "s4", "s5", "s6", "s7", "s8", "-"}
-        IO.File.WriteAllLines(qLst, q.Select(Function(x) "# " & x & " #"), Text.Encoding.GetEncoding("shift_jis"))
+        WriteLst(q)
         Assert.True(SetupFileStore.LoadSetupInfo(0, ""))
         With SetupFileStore.CurrentSetup
             Assert.Equal(q, { .Kind, .qAppId, .qAppNme, .qFolOrg, .CopyFolder, .ExeFile, .qFolSub1, .qFolSub2,
@@ -83,7 +87,7 @@ Public Class SetupTests
     Public Sub StartFailsWithTheErrorOnAShortSetupLst()
         Dim nErr As Integer
         Dim qErr As String = ""
-        IO.File.WriteAllLines(qLst, {"# i #", "# id #", "# name #"}, Text.Encoding.GetEncoding("shift_jis"))
+        WriteLst({"i", "id", "name"})
         Assert.False(SetupFileStore.LoadSetupInfo(nErr, qErr))
         Assert.NotEqual(0, nErr)
         Assert.NotEqual("", qErr)
