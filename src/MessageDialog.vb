@@ -19,10 +19,10 @@ Module MessageDialog
     Public Sub a_MailExe(ByVal qAdrTo As String, ByVal qAdrCc As String, ByVal qAdrBcc As String, ByVal qSubject As String, ByVal qBody As String, ByVal qMsg As String)
         Dim qTtl As String
         Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
-        ' Subject and body are percent-encoded in Shift_JIS. The addresses are put into the mailto
-        ' string unencoded.
-        qSubject = System.Web.HttpUtility.UrlEncode(qSubject, enc)
-        qBody = System.Web.HttpUtility.UrlEncode(qBody, enc)
+        ' Subject and body are percent-encoded in Shift_JIS, a space as %20: in a mailto URI a "+"
+        ' stays a plus sign. The addresses are put into the mailto string unencoded.
+        qSubject = System.Web.HttpUtility.UrlEncode(qSubject, enc).Replace("+", "%20")
+        qBody = System.Web.HttpUtility.UrlEncode(qBody, enc).Replace("+", "%20")
 
         If qMsg <> "" Then
             q0Msg = qMsg
