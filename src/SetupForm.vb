@@ -169,7 +169,7 @@ Public Class SetupForm
         Dim bokPrc As Boolean = False
         Dim n1Err As Integer = 0
         Dim q0Err As String = ""
-        Dim q1Err As String = ""
+        Dim q1FolSub As String = ""
 
         Dim q1FolOrg As String = ""     '元フォルダー
 
@@ -214,7 +214,7 @@ Public Class SetupForm
                 End If
 
                 'アンインストールアイコン
-                aSup_SttMnu(qAppNme:=.qAppNme & "アンインストール", qPthFil:=q_AddYen(.CopyFolder) & "setuu.exe",
+                aSup_SttMnu(qAppNme:=.qAppNme & "アンインストール", qPthFil:=q_AddYen(.CopyFolder) & SetuuExeName,
                             nSizWin:=1, qParMta:="", qFolWrk:="", qHotKey:="", qCmt:="")
 
                 '下位フォルダー作成
@@ -222,29 +222,29 @@ Public Class SetupForm
 
                     '下位フォルダー設定
                     Select Case i
-                        Case 1 : q1Err = .qFolSub1
-                        Case 2 : q1Err = .qFolSub2
-                        Case 3 : q1Err = .qFolSub3
-                        Case 4 : q1Err = .qFolSub4
-                        Case 5 : q1Err = .qFolSub5
-                        Case 6 : q1Err = .qFolSub6
-                        Case 7 : q1Err = .qFolSub7
-                        Case 8 : q1Err = .qFolSub8
-                        Case 9 : q1Err = .qFolSub9
+                        Case 1 : q1FolSub = .qFolSub1
+                        Case 2 : q1FolSub = .qFolSub2
+                        Case 3 : q1FolSub = .qFolSub3
+                        Case 4 : q1FolSub = .qFolSub4
+                        Case 5 : q1FolSub = .qFolSub5
+                        Case 6 : q1FolSub = .qFolSub6
+                        Case 7 : q1FolSub = .qFolSub7
+                        Case 8 : q1FolSub = .qFolSub8
+                        Case 9 : q1FolSub = .qFolSub9
                     End Select
 
-                    If q1Err = "-" OrElse q1Err = "" Then
+                    If q1FolSub = "-" OrElse q1FolSub = "" Then
                         Continue For
                     End If
 
                     'フォルダー作成
-                    If bSup_MakFol(.CopyFolder & "\" & q1Err, n1Err, q0Err) = False Then
+                    If bSup_MakFol(.CopyFolder & "\" & q1FolSub, n1Err, q0Err) = False Then
                         GoTo PrcEnd
                     End If
                     ' The sub-folder is copied from the same-named sub-folder under q1FolOrg. For
                     ' example, a slot value of "data" copies from q1FolOrg\data to
                     ' CopyFolder\data.
-                    If b_FilCpyWil(True, q_AddYen(q1FolOrg) & q1Err, "*.*", q_AddYen(.CopyFolder) & q1Err, n1Err, q0Err) = False Then
+                    If b_FilCpyWil(True, q_AddYen(q1FolOrg) & q1FolSub, "*.*", q_AddYen(.CopyFolder) & q1FolSub, n1Err, q0Err) = False Then
                         GoTo PrcEnd
                     End If
                 Next
@@ -303,7 +303,7 @@ PrcEnd:
         Dim bokPrc As Boolean = False
         Dim n1Err As Integer = 0
         Dim q0Err As String = ""
-        Dim q1Err As String = ""
+        Dim q1FolSub As String = ""
 
         Dim q1FolOrg As String = ""     '元フォルダー
         Dim q3Exe As String = ""
@@ -358,7 +358,7 @@ PrcEnd:
                 End If
 
                 'アンインストールアイコン
-                aSup_SttMnu(qAppNme:=.qAppNme & "アンインストール", qPthFil:=q_AddYen(.CopyFolder) & "setuu.exe",
+                aSup_SttMnu(qAppNme:=.qAppNme & "アンインストール", qPthFil:=q_AddYen(.CopyFolder) & SetuuExeName,
                             nSizWin:=1, qParMta:="", qFolWrk:="", qHotKey:="", qCmt:="")
 
                 '下位フォルダー作成
@@ -366,26 +366,26 @@ PrcEnd:
 
                     '下位フォルダー設定
                     Select Case i
-                        Case 1 : q1Err = .qFolSub1
-                        Case 2 : q1Err = .qFolSub2
-                        Case 3 : q1Err = .qFolSub3
-                        Case 4 : q1Err = .qFolSub4
-                        Case 5 : q1Err = .qFolSub5
-                        Case 6 : q1Err = .qFolSub6
-                        Case 7 : q1Err = .qFolSub7
-                        Case 8 : q1Err = .qFolSub8
-                        Case 9 : q1Err = .qFolSub9
+                        Case 1 : q1FolSub = .qFolSub1
+                        Case 2 : q1FolSub = .qFolSub2
+                        Case 3 : q1FolSub = .qFolSub3
+                        Case 4 : q1FolSub = .qFolSub4
+                        Case 5 : q1FolSub = .qFolSub5
+                        Case 6 : q1FolSub = .qFolSub6
+                        Case 7 : q1FolSub = .qFolSub7
+                        Case 8 : q1FolSub = .qFolSub8
+                        Case 9 : q1FolSub = .qFolSub9
                     End Select
 
-                    If q1Err = "-" OrElse q1Err = "" Then
+                    If q1FolSub = "-" OrElse q1FolSub = "" Then
                         Continue For
                     End If
 
                     'フォルダー作成
-                    If bSup_MakFol(.CopyFolder & "\" & q1Err, n1Err, q0Err) = False Then
+                    If bSup_MakFol(.CopyFolder & "\" & q1FolSub, n1Err, q0Err) = False Then
                         GoTo PrcEnd
                     End If
-                    If b_FilCpyWil(True, q_AddYen(q1FolOrg) & q1Err, "*.*", q_AddYen(.CopyFolder) & q1Err, n1Err, q0Err) = False Then
+                    If b_FilCpyWil(True, q_AddYen(q1FolOrg) & q1FolSub, "*.*", q_AddYen(.CopyFolder) & q1FolSub, n1Err, q0Err) = False Then
                         GoTo PrcEnd
                     End If
                 Next
