@@ -14,8 +14,8 @@ Module Program
     Public Sub Main()
         ' Stays 0, with the text empty, when setup.lst is missing or its check fails, because
         ' LoadSetupInfo fills these only from a caught exception.
-        Dim nContErry As Integer
-        Dim qContErry As String = ""
+        Dim n1Err As Integer
+        Dim q1Err As String = ""
 
         '○一時フォルダ   ：「C:\ProgramWaTmp\」の内容を、起動のたびに削除！！
         FileHelper.a_DelTmp("C:\ProgramWaTmp\")
@@ -25,10 +25,10 @@ Module Program
         ' 【メイン】処理を実行
         '-------------------------------------------------------------------------
         '○setup.lstファイルの読込み
-        If Not SetupFileStore.LoadSetupInfo(nContErry, qContErry) Then
+        If Not SetupFileStore.LoadSetupInfo(n1Err, q1Err) Then
             FileHelper.q0Msg = "ファイルエラーがありました。" + vbCrLf _
                      & vbCrLf _
-                     & "エラー内容(" & nContErry.ToString & ")： " & qContErry + vbCrLf _
+                     & "エラー内容(" & n1Err.ToString & ")： " & q1Err + vbCrLf _
                      & vbCrLf _
                      & "お手数をおかけいたしますが、一度終了し、問題を解決してください。"
             FileHelper.q0Ttl = "■ ファイルエラー ■"

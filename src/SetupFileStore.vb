@@ -17,7 +17,6 @@ Module SetupFileStore
     '==================================================================================
     Public Function LoadSetupInfo(ByRef nRetErr As Integer, ByRef qRetErr As String) As Boolean  'True:処理続行
         Dim b_Exs As Boolean = False
-        Dim i_Ret As Boolean = False
 
         '' ○オープンするファイル(setup.lst)をフルパスで
         Dim qFilSup As String = ""
@@ -39,8 +38,8 @@ Module SetupFileStore
         Try
             ' setup.lst is Shift JIS; SaveSetuuList writes setuu.lst with the same code page under
             ' another name.
-            Using teireader As New IO.StreamReader(qFilSup, Text.Encoding.GetEncoding("sjis"))
-                With teireader
+            Using reader As New IO.StreamReader(qFilSup, Text.Encoding.GetEncoding("sjis"))
+                With reader
                     ' The lines are positional: kind, id, name, source folder, copy folder,
                     ' executable, then nine subfolders. Past the end of the file ReadLine returns
                     ' Nothing, and the Length calls below then throw, which is reported as a read
@@ -91,8 +90,7 @@ Module SetupFileStore
         End Try
 
         ' Reached only when all fifteen lines were read and cut; every earlier exit returns False.
-        i_Ret = True
-        LoadSetupInfo = i_Ret
+        LoadSetupInfo = True
     End Function
 
     '==================================================================================
@@ -143,8 +141,6 @@ Module SetupFileStore
     Public CurrentSetuu As SetupFileStore.SuuStr
     '
     Public Function SaveSetuuList(ByRef nRetErr As Integer, ByRef qRetErr As String) As Boolean  'True:処理続行
-        Dim i_Ret As Boolean = False
-
         '' ○オープンするファイル(setuu.lst)をフルパスで
         Dim qFilSuu As String = ""
 
@@ -162,8 +158,8 @@ Module SetupFileStore
         'アンインストールセットアップファイル[setuu.lst]の内容を書き込む
         Try
             ' False overwrites any existing setuu.lst instead of appending.
-            Dim teiwriter As New IO.StreamWriter(qFilSuu, False, Text.Encoding.GetEncoding("shift_jis"))
-            With teiwriter
+            Dim writer As New IO.StreamWriter(qFilSuu, False, Text.Encoding.GetEncoding("shift_jis"))
+            With writer
                 ' The file has four lines: a "-" in the kind position, then id, name and
                 ' application folder.
                 .WriteLine("-")
@@ -181,7 +177,6 @@ Module SetupFileStore
             Exit Function
         End Try
 
-        i_Ret = True
-        SaveSetuuList = i_Ret
+        SaveSetuuList = True
     End Function
 End Module
