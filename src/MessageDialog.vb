@@ -110,8 +110,6 @@ ExitSub:
     ''' </summary>
     Public Function n_MsgBox(ByVal nKnd As Integer, ByVal qMsg As String, ByVal qTtl As String, _
                                 Optional ByVal nTme As Integer = 30, Optional ByVal bFocYes As Boolean = True) As Integer
-        Dim nRet As Integer = 0
-
         ' The form reads its settings from o0MsbT and writes the result back there, so they must
         ' be stored before ShowDialog and read after it.
         With o0MsbT
@@ -134,9 +132,7 @@ ExitSub:
         End With
 
         ' Still 0 unless a button was clicked, because Load resets nRet.
-        nRet = o0MsbT.nRet
-
-        Return nRet
+        Return o0MsbT.nRet
     End Function
 
     ''' <summary>

@@ -1,21 +1,17 @@
-Imports System.Web   ' UrlEncodeを使用しない場合はコメントアウト
-
-Imports FileHelper
-
 Public Class MessageForm
 
 #Region "-> Form/Controls"
 
 #Region "[Form]"
 
-    Private Sub zMsb_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MessageForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         o0MsbT.nRet = 0
 
         a_FrmHid(Me, True)
     End Sub
 
-    Private Sub zMsb_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub MessageForm_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         aMsb_SetCon()
         a_FrmCtr(Me, False)
@@ -177,7 +173,7 @@ Public Class MessageForm
             End With
             With CloseTimer
                 ' Seconds to milliseconds: 30 gives 30000.
-                If o0MsbT.nTme > 0 Then .Interval = 1000 * o0MsbT.nTme
+                .Interval = 1000 * o0MsbT.nTme
                 .Enabled = True
             End With
         End If
